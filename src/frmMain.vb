@@ -68,7 +68,7 @@ Public Class frmMain
         ' Get the code ready
         Try
             ' Seeded from the clock, so two starts within the same clock tick show the same code.
-            Dim xRnd As New Random(Timer)
+            Dim xRnd As New Random(DateAndTime.Timer)
             Dim p, pp, ppp As Integer
             ' The upper bound of Next is exclusive, so each part is 1000 to 9998 and always four
             ' digits, e.g. "4821-6530-1194" (shown in p, ppp, pp order).
