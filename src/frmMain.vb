@@ -224,7 +224,7 @@ Err_Handler:
         MsgBox("To use AntiBrowser:" & vbNewLine & _
                 "Right-click the desktop or start menu shortcut to your regular web browser" & vbNewLine & _
                 "Click Properties" & vbNewLine & _
-                "Change the 'Target' field to " & cText.AddDoubleQuotes(System.IO.Path.Combine(CurDir, Lorbeto.App.ExeName)))
+                "Change the 'Target' field to " & cText.AddDoubleQuotes(System.IO.Path.Combine(Application.StartupPath, Lorbeto.App.ExeName)))
     End Sub
 
     Private Sub txtTasks_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkClickedEventArgs) Handles txtTasks.LinkClicked
